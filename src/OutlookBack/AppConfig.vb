@@ -1,0 +1,4 @@
+Namespace OutlookBack
+Public Class AppConfig
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace OutlookBack
+Public Class TaskManager
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace OutlookBack
+Public Class UserInfo
+    Public UserId As String = Environment.UserName
+End Class
+End Namespace
