@@ -1,10 +1,12 @@
 Namespace App.Strings
 ''' <summary>
 ''' The program's strings, one function each. ReportUrl is read from the ReportUrl setting of App.config.
+''' Under Mono, HttpUtility's first use swaps ConfigurationManager.AppSettings for those of a web.config,
+''' so the setting is read from the program's own config file.
 ''' </summary>
 Public Module StringTable
     Public Function ReportUrl() As String
-        Return Configuration.ConfigurationManager.AppSettings("ReportUrl")
+        Return Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None).AppSettings.Settings("ReportUrl").Value
     End Function
     Public Function VersionSeparator() As String
         Return "."
