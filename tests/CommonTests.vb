@@ -1,5 +1,3 @@
-Imports System.Management
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class CommonTests

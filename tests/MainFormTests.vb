@@ -1,6 +1,3 @@
-Imports System.Management
-Imports System.Threading
-
 Public Class MainFormTests
     Private Shared Sub WaitFor(done As Func(Of Boolean))
         Dim deadline = DateTime.Now.AddSeconds(10)
