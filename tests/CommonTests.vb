@@ -55,6 +55,23 @@ Public Class CommonTests
     End Sub
 
     <Fact>
+    Public Sub WriteFileHashWritesTheSha256OfTheFirst102400Bytes()
+        Dim source = Path.Combine(Folder, "source.bin")
+        Dim target = Path.Combine(Folder, "target.txt")
+        Dim bytes = Enumerable.Range(0, 150000).Select(Function(i) CByte(i Mod 251)).ToArray()
+        Using sha = Security.Cryptography.SHA256.Create()
+            For Each length In {0, 150000}
+                File.WriteAllBytes(source, bytes.Take(length).ToArray())
+                Using held As New FileStream(source, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+                    WriteFileHash(source, target)
+                End Using
+                Dim expected = BitConverter.ToString(sha.ComputeHash(bytes, 0, Math.Min(length, 102400))).Replace("-", "").ToLower()
+                Assert.Equal({expected}, File.ReadAllLines(target))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LockFileBlocksOnlyWhileFresh()
         Assert.True(CheckLockFile())
         CreateLockFile()

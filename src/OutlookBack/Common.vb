@@ -61,7 +61,7 @@ Assembly.GetExecutingAssembly.CodeBase)
                         Using reader As BinaryReader = New BinaryReader(buffer)
                             Using hash As SHA256 = SHA256.Create()
                                 ' ReadBytes takes at most 102400 bytes in one call. A shorter file
-                                ' gives all its bytes, and an empty file an empty line.
+                                ' gives all its bytes, and an empty file the hash of no bytes.
                                 Call writer.WriteLine(BytesToHex(hash, reader.ReadBytes(102400)))
                             End Using
                         End Using
@@ -74,6 +74,7 @@ Assembly.GetExecutingAssembly.CodeBase)
 
     Private Function BytesToHex(ByVal algorithm As HashAlgorithm, ByVal data As Byte()) As String
         Dim builder As New StringBuilder()
+        data = algorithm.ComputeHash(data)
         For i As Integer = 0 To data.Length - 1
             Call builder.Append(data(i).ToString(StringTable.HexFormat()))
         Next
