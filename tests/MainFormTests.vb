@@ -12,6 +12,7 @@ Public Class MainFormTests
     Public Sub RefreshListsDrivesAndCancelKeepsTheList()
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Using form As New MainForm()
+            Assert.True(File.Exists(Path.Combine(AppDirectory, "App.exe")))
             form.Show()
             WaitFor(Function() form.DriveList.Items.Count > 0)
             Assert.Equal(Drives.Keys, form.DriveList.Items.Cast(Of String)())

@@ -20,7 +20,7 @@ Module Common
     Public Tasks As New TaskManager
     Public User As New UserInfo
     Public AppDirectory As String = System.IO.Path.GetDirectoryName(
-Assembly.GetExecutingAssembly.CodeBase)
+Assembly.GetExecutingAssembly.Location)
 
     Public Function GetVersion()
         Dim parts = My.Application.Info.Version.ToString.Split(New Char() {CChar(".")})
@@ -169,12 +169,15 @@ Assembly.GetExecutingAssembly.CodeBase)
             request.ContentType = StringTable.ReportContentType()
             ' Must be the UTF-8 byte count, not the string length.
             request.ContentLength = data.Length
-            Dim requestStream = request.GetRequestStream()
-            Call requestStream.Write(data, 0, data.Length)
-            Call requestStream.Close()
-            Dim responseStream = CType(request.GetResponse(), HttpWebResponse).GetResponseStream()
-            Dim reader = New StreamReader(responseStream)
-            Call reader.ReadToEnd()
+            Using requestStream = request.GetRequestStream()
+                Call requestStream.Write(data, 0, data.Length)
+            End Using
+            Using response = CType(request.GetResponse(), HttpWebResponse)
+                Dim responseStream = response.GetResponseStream()
+                Using reader = New StreamReader(responseStream)
+                    Call reader.ReadToEnd()
+                End Using
+            End Using
         Catch
         End Try
         ' Shown whether or not the report was sent, and modal, so the caller waits until the user
