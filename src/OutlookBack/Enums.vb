@@ -1,4 +1,4 @@
-Namespace 뫯
+Namespace OutlookBack
 ''' <summary>
 ''' 특정 단체의 사용자 구분 
 ''' </summary>
