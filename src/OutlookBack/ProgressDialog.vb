@@ -34,9 +34,9 @@ Public Class ProgressDialog
             start_point.X = MousePosition.X - Location.X
             start_point.Y = MousePosition.Y - Location.Y
         ElseIf m.Msg = WM_MOUSEMOVE Then
-            ' Compared for equality with 1, so the form moves only while the left button alone is
-            ' held. Holding Shift or Ctrl changes WParam and the drag stops.
-            If m.WParam.ToInt32 = 1 Then
+            ' Compared for equality with MK_LBUTTON, so the form moves only while the left button
+            ' alone is held. Holding Shift or Ctrl changes WParam and the drag stops.
+            If m.WParam.ToInt32 = MK_LBUTTON Then
                 Me.Left = MousePosition.X - start_point.X
                 Me.Top = MousePosition.Y - start_point.Y
             End If
