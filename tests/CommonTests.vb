@@ -83,10 +83,10 @@ Public Class CommonTests
 
     <Fact>
     Public Sub RefreshDrivesSkipsDiscsAndRepeatsAndIsLocalDriveMatchesDevices()
-        Dim rows = {New ManagementObject("X:", "Data", 3, "Local Fixed Disk"),
-                    New ManagementObject("Y:", "Disc", 5, "CD-ROM Disc"),
-                    New ManagementObject("X:", "Data", 3, "Local Fixed Disk"),
-                    New ManagementObject("Z:", "Backup", 2, "Removable Disk")}
+        Dim rows = {New ManagementObject("X:", "Data", 3),
+                    New ManagementObject("Y:", "Disc", 5),
+                    New ManagementObject("X:", "Data", 3),
+                    New ManagementObject("Z:", "Backup", 2)}
         ManagementObjectSearcher.TestDisks.AddRange(rows)
         Try
             RefreshDrives()

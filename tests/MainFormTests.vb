@@ -19,7 +19,7 @@ Public Class MainFormTests
             Assert.Empty(Application.OpenForms.OfType(Of ProgressDialog)())
 
             Dim listed = form.DriveList.Items.Cast(Of String)().ToList()
-            ManagementObjectSearcher.TestDisks.Add(New ManagementObject("Q:", "New", 3, "Local Fixed Disk"))
+            ManagementObjectSearcher.TestDisks.Add(New ManagementObject("Q:", "New", 3))
             Try
                 form.btnRefresh.PerformClick()
                 Dim dialog = Application.OpenForms.OfType(Of ProgressDialog)().Single()

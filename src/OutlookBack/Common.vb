@@ -173,8 +173,7 @@ Assembly.GetExecutingAssembly.Location)
                 Call requestStream.Write(data, 0, data.Length)
             End Using
             Using response = CType(request.GetResponse(), HttpWebResponse)
-                Dim responseStream = response.GetResponseStream()
-                Using reader = New StreamReader(responseStream)
+                Using reader = New StreamReader(response.GetResponseStream())
                     Call reader.ReadToEnd()
                 End Using
             End Using
@@ -197,19 +196,18 @@ Assembly.GetExecutingAssembly.Location)
             ' Key and value are the same "device, label" text. Duplicates are skipped because
             ' Dictionary.Add throws on a repeated key.
             For Each disk As ManagementObject In disks
-                Dim info = CStr(disk.Item(StringTable.DiskInfoProperty()))
-                If CInt(disk.Item(StringTable.DriveTypeProperty())) = 5 Then
+                If CInt(disk.Item(StringTable.DriveTypeProperty())) = DriveType.CDRom Then
                     Continue For
                 End If
-                If Drives.ContainsKey(CStr(disk.Item(StringTable.DeviceIdProperty()) & StringTable.DriveLabelSeparator() & disk.Item(StringTable.DriveLabelProperty()) &
-                                         StringTable.DriveLabelSuffix())) Then
+                If Drives.ContainsKey(disk.Item(StringTable.DeviceIdProperty()) & StringTable.DriveLabelSeparator() & disk.Item(StringTable.DriveLabelProperty()) &
+                                         StringTable.DriveLabelSuffix()) Then
                     Continue For
                 End If
                 If disk.Item(StringTable.DeviceIdProperty()) Is Nothing Then
                     Continue For
                 Else
-                    Drives.Add(CStr(disk.Item(StringTable.DeviceIdProperty()) & StringTable.DriveLabelSeparator() & disk.Item(StringTable.DriveLabelProperty()) &
-                                    StringTable.DriveLabelSuffix()), CStr(disk.Item(StringTable.DeviceIdProperty()) & StringTable.DriveLabelSeparator() & disk.Item(StringTable.DriveLabelProperty()) & StringTable.DriveLabelSuffix()))
+                    Drives.Add(disk.Item(StringTable.DeviceIdProperty()) & StringTable.DriveLabelSeparator() & disk.Item(StringTable.DriveLabelProperty()) &
+                                    StringTable.DriveLabelSuffix(), disk.Item(StringTable.DeviceIdProperty()) & StringTable.DriveLabelSeparator() & disk.Item(StringTable.DriveLabelProperty()) & StringTable.DriveLabelSuffix())
                 End If
             Next
         Catch ex As Exception
@@ -257,7 +255,7 @@ Assembly.GetExecutingAssembly.Location)
             unitIndex += 1
             value /= 1024
         Loop
-        value = Math.Round(CDbl(value), 2)
+        value = Math.Round(value, 2)
         Select Case unitIndex
             Case 0
                 unit = StringTable.UnitBytes()

@@ -7,11 +7,10 @@ Imports System.IO
 Namespace System.Management
 Public Class ManagementObject
     Private ReadOnly Properties As New Dictionary(Of String, Object)
-    Public Sub New(deviceId As String, volumeName As String, driveType As Integer, description As String)
+    Public Sub New(deviceId As String, volumeName As String, driveType As Integer)
         Properties("DeviceID") = deviceId
         Properties("VolumeName") = volumeName
         Properties("DriveType") = driveType
-        Properties("Description") = description
     End Sub
     Default Public ReadOnly Property Item(name As String) As Object
         Get
@@ -32,7 +31,7 @@ Public Class ManagementObjectSearcher
     Public Function [Get]() As ManagementObjectCollection
         Dim disks As New ManagementObjectCollection
         For Each drive In DriveInfo.GetDrives()
-            disks.Add(New ManagementObject(drive.Name, drive.VolumeLabel, drive.DriveType, drive.DriveType.ToString()))
+            disks.Add(New ManagementObject(drive.Name, drive.VolumeLabel, drive.DriveType))
         Next
         disks.AddRange(TestDisks)
         Return disks

@@ -41,9 +41,6 @@ Public Module StringTable
     Public Function DriveTypeProperty() As String
         Return "DriveType"
     End Function
-    Public Function DiskInfoProperty() As String
-        Return "Description"
-    End Function
     Public Function DriveLabelSeparator() As String
         Return ", "
     End Function
